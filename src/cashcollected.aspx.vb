@@ -130,17 +130,17 @@ Partial Public Class Collection_CashCollected
             cmbSub.Visible = False
         ElseIf ddlModl.SelectedValue = "OP" Or ddlModl.SelectedValue = "IP" Then
             If cmbSub.Value <> "" Then
-                Strqry = " AND CN_CODE = '" & hdnCode.Value.Replace("'", "''") & "' "
+                Strqry = Strqry & " AND CN_CODE = '" & hdnCode.Value.Replace("'", "''") & "' "
             End If
             modl = ddlModl.SelectedValue
         ElseIf ddlModl.SelectedValue = "PH" Then
             If cmbSub.Value <> "" Then
-                Strqry = " AND OU_CODE =  '" & hdnCode.Value.Replace("'", "''") & "' "
+                Strqry = Strqry & " AND OU_CODE =  '" & hdnCode.Value.Replace("'", "''") & "' "
             End If
             modl = ddlModl.SelectedValue
         ElseIf ddlModl.SelectedValue = "LB" Then
             If cmbSub.Value <> "" Then
-                Strqry = " AND OU_CODE =  '" & hdnCode.Value.Replace("'", "''") & "' "
+                Strqry = Strqry & " AND OU_CODE =  '" & hdnCode.Value.Replace("'", "''") & "' "
             End If
             modl = ddlModl.SelectedValue
         End If
