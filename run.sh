@@ -6,24 +6,30 @@ cd "$(dirname "$0")"
 root=$PWD
 mkdir -p .run
 
-stop() {
-  for p in .run/*.pid /var/lib/postgresql/15/main/postmaster.pid; do
-    [ -f "$p" ] && kill "$(head -n 1 "$p")" 2>/dev/null || true
+kill_pids() {
+  for p in "$@"; do
+    [ -f "$p" ] || continue
+    pid=$(head -n 1 "$p")
+    kill "$pid" 2>/dev/null || continue
+    for i in $(seq 50); do kill -0 "$pid" 2>/dev/null || break; sleep 0.1; done
   done
-  rm -f .run/*.pid
+}
+
+stop() {
+  kill_pids .run/*.pid /var/lib/postgresql/15/main/postmaster.pid
 }
 
 start() {
-  stop
+  kill_pids .run/*.pid
   command -v fastcgi-mono-server4 >/dev/null && command -v nginx >/dev/null && command -v pg_ctlcluster >/dev/null ||
     { apt-get update -q && DEBIAN_FRONTEND=noninteractive apt-get install -y -q mono-devel mono-fastcgi-server4 nginx-light postgresql; }
   (cd src && npm install --no-audit --no-fund --silent && dotnet build -v q -nologo)
   cp stubs/login.aspx src/login.aspx
 
-  pg_ctlcluster 15 main start
+  pg_ctlcluster 15 main status > /dev/null || pg_ctlcluster 15 main start
   su postgres -c "psql -qc \"CREATE ROLE cas LOGIN PASSWORD 'cas'\"" 2>/dev/null || true
   su postgres -c "createdb -O cas cas" 2>/dev/null || true
-  PGPASSWORD=cas psql -h 127.0.0.1 -U cas -d cas -q -v ON_ERROR_STOP=1 -f src/db/schema.sql
+  PGPASSWORD=cas PGOPTIONS="-c client_min_messages=warning" psql -h 127.0.0.1 -U cas -d cas -q -v ON_ERROR_STOP=1 -f src/db/schema.sql
 
   PATH="$root/stubs:$PATH" nohup fastcgi-mono-server4 /applications=/:"$root/src" /socket=tcp:127.0.0.1:9000 > .run/fastcgi.log 2>&1 &
   echo $! > .run/fastcgi.pid
