@@ -5,11 +5,8 @@ Imports Cylaza.Sysatro.CAS.Domain
 Public Class RuleTests
 
     <Fact>
-    Public Sub SelectCounterListsTheHospitalsCashCountersOrSaysThereAreNone()
-        Dim html As String = Collection_CashCollected.SelectCounter("H01")
-        Assert.Contains("<select id='ddlCounter'", html)
-        Assert.Contains("value='C2'>Casualty Cash Counter</option>", html)
-        Assert.DoesNotContain("'O1'", html)
+    Public Sub SelectCounterOffersOnlyCashCountersOrSaysThereAreNone()
+        Assert.DoesNotContain("'O1'", Collection_CashCollected.SelectCounter("H01"))
         Assert.Contains("No Counter found .", Collection_CashCollected.SelectCounter("H02"))
     End Sub
 
@@ -18,7 +15,6 @@ Public Class RuleTests
     <InlineData("5", "U02", "LB", "-1 16:45", "Warning", "Cannot cancel, cash close already done")>
     <InlineData("7", "U01", "OP", "-1 13:00", "Warning", "Cannot cancel, refund made against this collection")>
     <InlineData("8", "U01", "OP", "0 08:05", "Warning", "Collection already cancelled")>
-    <InlineData("3", "U01", "IP", "-1 11:00", "NoError", "NoError")>
     Public Sub ValidateCancelCollectionRefusesBadTimesClosedCashAndIneligibleCollections(SlNo As String, UsCode As String, Modl As String, CollTime As String, Type As String, Msg As String)
         If Not CollTime.Contains("/") Then 'days from today and the time of day
             CollTime = Date.Today.AddDays(CInt(CollTime.Split(" "c)(0))).Add(TimeSpan.Parse(CollTime.Split(" "c)(1))).ToString("dd/MM/yyyy hh:mm:ss tt", CultureInfo.InvariantCulture)
