@@ -207,6 +207,7 @@ Partial Public Class Collection_CashCollected
         Catch ex As Exception
             Dim objGenFun As New GenFunction
             objGenFun.AddToLogFile("Method : " + System.Reflection.MethodBase.GetCurrentMethod().Name + " , Exception: " + ex.Message + " Exception Path : " + System.Web.HttpContext.Current.Request.RawUrl, ex, "", "")
+            Return "<br /><div style='width: 68%;' >Failed to load counters.</div>"
 
         End Try
 
@@ -431,6 +432,8 @@ Partial Public Class Collection_CashCollected
             Return msgErrRet
         Catch ex As Exception
             objGenFun.AddToLogFile("Method : " + System.Reflection.MethodBase.GetCurrentMethod().Name + " , Exception: " + ex.Message + " Exception Path : " + System.Web.HttpContext.Current.Request.RawUrl, ex, "", "")
+            msgErrRet.type = "Error"
+            msgErrRet.msg = "Failed to cancel collection"
             Return msgErrRet
         End Try
 
@@ -468,6 +471,8 @@ Partial Public Class Collection_CashCollected
             Return msgErrRet
         Catch ex As Exception
             objGenFun.AddToLogFile("Method : " + System.Reflection.MethodBase.GetCurrentMethod().Name + " , Exception: " + ex.Message + " Exception Path : " + System.Web.HttpContext.Current.Request.RawUrl, ex, "", "")
+            msgErrRet.type = "Error"
+            msgErrRet.msg = "Failed to cancel collection"
             Return msgErrRet
         End Try
 
