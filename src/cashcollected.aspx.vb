@@ -174,35 +174,35 @@ Partial Public Class Collection_CashCollected
 
     <WebMethod()> _
     Public Shared Function SelectCounter(ByVal sMhCode As String) As String
-        Dim strpm As New DataTable
-        Dim sbCookies As New StringBuilder
-        sbCookies.Append("")
+        Dim dtCounters As New DataTable
+        Dim sbCounters As New StringBuilder
+        sbCounters.Append("")
         Try
 
             Dim objInsuranceBLL As New InsuranceBLL
-            strpm = objInsuranceBLL.GetCounters("" & sMhCode & "")
+            dtCounters = objInsuranceBLL.GetCounters("" & sMhCode & "")
             Dim PMDesc As String = ""
             Dim PMCode As Integer = 0
-            If (strpm.Rows.Count > 0) Then
+            If (dtCounters.Rows.Count > 0) Then
 
-                sbCookies.AppendLine("<div style='margin-top:15px'>")
-                sbCookies.AppendLine("<table class='W100'>")
-                sbCookies.AppendLine("<tr>")
-                sbCookies.AppendLine("<select id='ddlCounter' style='width:100%'>")
-                For j As Integer = 0 To strpm.Rows.Count - 1
-                    sbCookies.AppendLine(" <option  value='" & strpm.Rows(j)("CN_CODE") & "'>" & strpm.Rows(j)("CNC_DESC") & "</option>")
+                sbCounters.AppendLine("<div style='margin-top:15px'>")
+                sbCounters.AppendLine("<table class='W100'>")
+                sbCounters.AppendLine("<tr>")
+                sbCounters.AppendLine("<select id='ddlCounter' style='width:100%'>")
+                For j As Integer = 0 To dtCounters.Rows.Count - 1
+                    sbCounters.AppendLine(" <option  value='" & dtCounters.Rows(j)("CN_CODE") & "'>" & dtCounters.Rows(j)("CNC_DESC") & "</option>")
                 Next
-                sbCookies.AppendLine("  </select>")
+                sbCounters.AppendLine("  </select>")
 
-                sbCookies.AppendLine(" </td>")
-                sbCookies.AppendLine(" </tr>")
-                sbCookies.AppendLine("  </table>")
+                sbCounters.AppendLine(" </td>")
+                sbCounters.AppendLine(" </tr>")
+                sbCounters.AppendLine("  </table>")
 
             Else
-                sbCookies.AppendLine("<br /><div style='width: 68%;' >No Counter found .</div>")
+                sbCounters.AppendLine("<br /><div style='width: 68%;' >No Counter found .</div>")
             End If
-            sbCookies.AppendLine("</div>")
-            Return sbCookies.ToString()
+            sbCounters.AppendLine("</div>")
+            Return sbCounters.ToString()
 
         Catch ex As Exception
             Dim objGenFun As New GenFunction
@@ -215,17 +215,17 @@ Partial Public Class Collection_CashCollected
 
     Private Function GetCounterName() As String
         Dim objCollectionBLL As New CollectionBLL
-        Dim strpm As New DataTable
-        strpm = objCollectionBLL.GetCounter(Session("HoCode"), Session("OpCounter"))
-        If IsNothing(strpm) Then
+        Dim dtCounter As New DataTable
+        dtCounter = objCollectionBLL.GetCounter(Session("HoCode"), Session("OpCounter"))
+        If IsNothing(dtCounter) Then
             Return ""
 
         End If
-        If strpm.Rows.Count = 0 Then
+        If dtCounter.Rows.Count = 0 Then
             Return ""
 
         End If
-        Return strpm.Rows(0).Item("CNC_DESC")
+        Return dtCounter.Rows(0).Item("CNC_DESC")
     End Function
 
     Protected Sub btnExportExcel_ServerClick(ByVal sender As Object, ByVal e As EventArgs) Handles btnExportExcel.ServerClick
@@ -329,10 +329,10 @@ Partial Public Class Collection_CashCollected
     End Sub
     Private Sub LoadIPCounter()
 
-        Dim opadvBLL As New IPAdmissionBLL
+        Dim ipadmBLL As New IPAdmissionBLL
         Dim _dtCostCentre As New DataTable
 
-        _dtCostCentre = opadvBLL.GetCounter(Session("HoCode"))
+        _dtCostCentre = ipadmBLL.GetCounter(Session("HoCode"))
 
         cmbSub.DataSource = _dtCostCentre
         cmbSub.DataTextField = "CNC_DESC"

@@ -20,9 +20,9 @@ Namespace CylazaFx40.Sysatro.CAS.Core
             ScriptManager.RegisterStartupScript(pg, pg.GetType(), Guid.NewGuid().ToString(), Script, True)
         End Sub
 
-        Public Sub AddToLogFile(ByVal Message As String, ByVal ex As Exception, ByVal Module1 As String, ByVal User As String)
+        Public Sub AddToLogFile(ByVal Message As String, ByVal ex As Exception, ByVal ModuleName As String, ByVal User As String)
             File.AppendAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "error.log"),
-                               Date.Now.ToString("yyyy-MM-dd HH:mm:ss") & " " & Module1 & " " & User & " " & Message & vbCrLf & ex.ToString() & vbCrLf)
+                               Date.Now.ToString("yyyy-MM-dd HH:mm:ss") & " " & ModuleName & " " & User & " " & Message & vbCrLf & ex.ToString() & vbCrLf)
         End Sub
 
         Public Function ConvertToDate(ByVal sDate As String, ByRef dtDate As Date, ByVal Format As String) As Boolean
