@@ -11,7 +11,6 @@ Imports System.Drawing
 
 Partial Public Class Collection_CashCollected
     Inherits System.Web.UI.Page
-    Dim _dtDenominations As New DataTable
     Dim dStartDate As Date = System.DateTime.Today
     Dim genFun As New GenFunction
     Private Sub RunScript(ByVal Script As String, Optional ByVal addScriptTag As Boolean = False)
@@ -93,7 +92,6 @@ Partial Public Class Collection_CashCollected
         Dim FDate As Date
         Dim TDate As Date
         Dim modl As String
-        Dim subb As String
 
         If txtFDate.Value <> "" Then
             If Not genFun.ConvertToDate(txtFDate.Value, FDate, "dd/MM/yyyy") Then
@@ -180,9 +178,7 @@ Partial Public Class Collection_CashCollected
         Try
 
             Dim objInsuranceBLL As New InsuranceBLL
-            dtCounters = objInsuranceBLL.GetCounters("" & sMhCode & "")
-            Dim PMDesc As String = ""
-            Dim PMCode As Integer = 0
+            dtCounters = objInsuranceBLL.GetCounters(sMhCode)
             If (dtCounters.Rows.Count > 0) Then
 
                 sbCounters.AppendLine("<div style='margin-top:15px'>")
@@ -274,7 +270,6 @@ Partial Public Class Collection_CashCollected
     End Sub
 
     Protected Function DateNullCheck(ByVal ObjDate As Object) As String
-        Dim genFun As New GenFunction
         If IsDBNull(ObjDate) Then
             Return ""
         ElseIf TypeOf ObjDate Is Date Then
